@@ -1012,6 +1012,41 @@ Public Class Form1
     End Function
 
     ''' <summary>
+    ''' Runs every second while Button11 has _sendTimer started. Each due plan copies its saved
+    ''' messages to its chat and then waits its interval; FLOOD_WAIT puts that plan off by the
+    ''' seconds the server asks for. One plan's error does not stop the others.
+    ''' </summary>
+    Private Async Sub _sendTimer_Tick(sender As Object, e As EventArgs) Handles _sendTimer.Tick
+        ' 이전 발송이 아직 진행 중이거나 로그인 전이면 건너뜀
+        If _isSending OrElse _client Is Nothing Then Return
+        _isSending = True
+        Try
+            For Each plan In _plans.ToList()
+                If plan.NextSend > Date.Now OrElse plan.TargetPeer Is Nothing OrElse plan.Items Is Nothing Then Continue For
+                Try
+                    For Each item In plan.Items
+                        ' 저장된 메시지(Saved Messages)를 대상 채팅방으로 복사
+                        Await _client.Messages_ForwardMessages(New InputPeerSelf(), {item.MsgId}, {RandLong()}, plan.TargetPeer)
+                        LOG($"발송: {plan.TargetTitle} ← {Trunc(item.Display, 40)}")
+                    Next
+                    plan.NextSend = Date.Now.AddMinutes(plan.IntervalMinutes)
+                Catch ex As Exception
+                    If ex.Message.Contains("FLOOD_WAIT") Then
+                        Dim sec = ParseFloodWaitSeconds(ex.Message)
+                        plan.NextSend = Date.Now.AddSeconds(sec)
+                        LOG($"FLOOD_WAIT: {plan.TargetTitle} {sec}초 후 재시도")
+                    Else
+                        plan.NextSend = Date.Now.AddMinutes(plan.IntervalMinutes)
+                        LOG($"발송 실패: {plan.TargetTitle} - {ex.Message}")
+                    End If
+                End Try
+            Next
+        Finally
+            _isSending = False
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Opens the vendor's web page in the default browser through the shell.
     ''' </summary>
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click

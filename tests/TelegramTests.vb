@@ -1,0 +1,51 @@
+Imports Newtonsoft.Json.Linq
+
+' Sign-in, the chat list, Saved Messages and the test send, through the WTelegramClient stand-in.
+Public Class TelegramTests
+
+    <Fact>
+    Public Sub SignInListsTheAccountsChats()
+        Dim form = Ui.SignedIn()
+        Assert.Contains("SMS 인증코드 입력", Ui.Shown)
+        Assert.Equal({"[채널/그룹] 공지 채널 (ID:1001)", "[구형그룹] 동호회 그룹 (ID:2001)", "[개인] friend_min (ID:3001)"},
+                     Ui.Texts(form.ComboBox3.Items))
+    End Sub
+
+    <Fact>
+    Public Sub WrongCodeLeavesNoChatList()
+        Ui.Reset()
+        Dim form = Ui.Open()
+        form.TextBox4.Text = "1234567"
+        form.TextBox5.Text = "0123456789abcdef0123456789abcdef"
+        form.TextBox13.Text = "+821012345678"
+        Ui.Answers.Enqueue("99999")
+        form.Button10.PerformClick()
+        Assert.Contains("로그인 실패: PHONE_CODE_INVALID", Ui.Shown)
+        Assert.Empty(form.ComboBox3.Items)
+    End Sub
+
+    <Fact>
+    Public Sub SavedMessagesAreListedNewestFirst()
+        Dim form = Ui.SignedIn()
+        form.Button4.PerformClick()
+        Assert.Equal({"[미디어] 미디어", "[미디어] 신제품 사진", "[텍스트] 오늘의 공지: 매일 오전 10시에 새 소식을 올립니다."},
+                     Ui.Texts(form.ComboBox2.Items))
+        Assert.Equal("불러온 항목: 3개", form.Label5.Text)
+    End Sub
+
+    <Fact>
+    Public Sub TestSendReachesTheChannelByUsernameAndById()
+        Dim form = Ui.SignedIn()
+        form.TextBox10.Text = "@notice_channel"
+        form.Button8.PerformClick()
+        form.TextBox10.Text = "1001"
+        form.TextBox11.Text = "5550001"
+        form.Button8.PerformClick()
+        form.TextBox11.Text = "999"
+        form.Button8.PerformClick()
+        Dim sent = Ui.Account()("channels")(0)("messages").Select(Function(m) CStr(m("text")))
+        Assert.Equal({"자동 메시지 테스트", "자동 메시지 테스트"}, sent)
+        Assert.Equal(2, Ui.Shown.Where(Function(s) s = "메시지 발송 완료!").Count())
+        Assert.Contains("발송 실패: CHANNEL_INVALID", Ui.Shown)
+    End Sub
+End Class
