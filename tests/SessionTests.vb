@@ -15,7 +15,7 @@ Public Class SessionTests
             Assert.False(CBool(Ui.CallPrivate(form, "CheckSession", args)))
             Assert.Equal("licence server stand-in: no session is valid here", args(0))
         Finally
-            server.Kill()
+            If Not server.HasExited Then server.Kill()
         End Try
     End Sub
 
