@@ -25,10 +25,6 @@ Public Class SendingTests
         form.Button6.PerformClick()
     End Sub
 
-    Private Shared Function Sent(list As String, index As Integer) As String()
-        Return Ui.Account()(list)(index)("messages").Select(Function(m) CStr(m("text"))).ToArray()
-    End Function
-
     <Fact>
     Public Sub PlanIsPostedAutomaticallyUntilStopped()
         Dim form = WithTwoItems()
@@ -38,8 +34,8 @@ Public Class SendingTests
         form.RadioButton1.Checked = True
         form.Button11.PerformClick()
         Assert.Equal("작업중지", form.Button11.Text)
-        Assert.True(Ui.Until(Function() Sent("channels", 0).Length = 2))
-        Assert.Equal({"", "신제품 사진"}, Sent("channels", 0))
+        Assert.True(Ui.Until(Function() Ui.Sent("channels", 0).Length = 2))
+        Assert.Equal({"", "신제품 사진"}, Ui.Sent("channels", 0))
         Assert.Equal(2, Ui.Texts(form.LOG_LIST.Items).Where(Function(l) l.Contains("발송: [채널/그룹] 공지 채널")).Count())
         form.Button11.PerformClick()
         Assert.Equal("작업시작", form.Button11.Text)
@@ -88,9 +84,9 @@ Public Class SendingTests
         Dim form = Ui.SignIn(Ui.Open())
         Assert.Equal(2, form.ListView2.Items.Count)
         form.Button11.PerformClick()
-        Assert.True(Ui.Until(Function() Sent("groups", 0).Length = 1))
+        Assert.True(Ui.Until(Function() Ui.Sent("groups", 0).Length = 1))
         Assert.Contains(Ui.Texts(form.LOG_LIST.Items), Function(l) l.Contains("발송 실패: old channel - CHANNEL_INVALID"))
-        Assert.Empty(Sent("channels", 0))
+        Assert.Empty(Ui.Sent("channels", 0))
         form.Button11.PerformClick()
     End Sub
 

@@ -1,5 +1,3 @@
-Imports Newtonsoft.Json.Linq
-
 ' Sign-in, the chat list, Saved Messages and the test send, through the WTelegramClient stand-in.
 Public Class TelegramTests
 
@@ -14,12 +12,7 @@ Public Class TelegramTests
     <Fact>
     Public Sub WrongCodeLeavesNoChatList()
         Ui.Reset()
-        Dim form = Ui.Open()
-        form.TextBox4.Text = "1234567"
-        form.TextBox5.Text = "0123456789abcdef0123456789abcdef"
-        form.TextBox13.Text = "+821012345678"
-        Ui.Answers.Enqueue("99999")
-        form.Button10.PerformClick()
+        Dim form = Ui.SignIn(Ui.Open(), "99999")
         Assert.Contains("로그인 실패: PHONE_CODE_INVALID", Ui.Shown)
         Assert.Empty(form.ComboBox3.Items)
     End Sub
@@ -43,8 +36,7 @@ Public Class TelegramTests
         form.Button8.PerformClick()
         form.TextBox11.Text = "999"
         form.Button8.PerformClick()
-        Dim sent = Ui.Account()("channels")(0)("messages").Select(Function(m) CStr(m("text")))
-        Assert.Equal({"자동 메시지 테스트", "자동 메시지 테스트"}, sent)
+        Assert.Equal({"자동 메시지 테스트", "자동 메시지 테스트"}, Ui.Sent("channels", 0))
         Assert.Equal(2, Ui.Shown.Where(Function(s) s = "메시지 발송 완료!").Count())
         Assert.Contains("발송 실패: CHANNEL_INVALID", Ui.Shown)
     End Sub

@@ -59,13 +59,13 @@ Friend Module Ui
         Return SignIn(Open())
     End Function
 
-    ''' <summary>Signs in with Button10 as the example account, answering its code.</summary>
-    Friend Function SignIn(form As Form1) As Form1
+    ''' <summary>Signs in with Button10 as the example account, answering the code (the account's by default).</summary>
+    Friend Function SignIn(form As Form1, Optional code As String = Nothing) As Form1
         Dim acc = Account()
         form.TextBox4.Text = CStr(acc("api_id"))
         form.TextBox5.Text = CStr(acc("api_hash"))
         form.TextBox13.Text = CStr(acc("phone_number"))
-        Answers.Enqueue(CStr(acc("code")))
+        Answers.Enqueue(If(code, CStr(acc("code"))))
         form.Button10.PerformClick()
         Return form
     End Function
@@ -73,6 +73,11 @@ Friend Module Ui
     ''' <summary>The account file as the Telegram stand-in has it now.</summary>
     Friend Function Account() As JObject
         Return JObject.Parse(File.ReadAllText(Path.Combine(Dir, "telegram-account.json")))
+    End Function
+
+    ''' <summary>The texts of the messages of one entry of the account file's list.</summary>
+    Friend Function Sent(list As String, index As Integer) As String()
+        Return Account()(list)(index)("messages").Select(Function(m) CStr(m("text"))).ToArray()
     End Function
 
     Friend Function Texts(items As IEnumerable) As String()
