@@ -274,6 +274,7 @@ Public Class Form1
             File.WriteAllText(PlansFilePath, json, System.Text.Encoding.UTF8)
 
         Catch ex As Exception
+            MessageBox.Show("계획 저장 실패: " & ex.Message)
         End Try
     End Sub
 
@@ -591,6 +592,7 @@ Public Class Form1
         ' manager in UpdateUI reads.
         Thread.CurrentThread.CurrentUICulture = culture
         UpdateUI()
+        If _sendTimer.Enabled Then Button11.Text = If(Button11.Text = "Start", "Stop", "작업중지")
         ' Re-selects the home tab after the resource pass, so the panel-positioning handler runs
         ' again.
         RadioButton1.Checked = True
@@ -615,6 +617,7 @@ Public Class Form1
             ' asking for a code again.
             _sessionPath = Path.Combine(Application.StartupPath, "wtelegram.session")
 
+            _client?.Dispose()
             _client = New Client(Function(what As String) As String
                                      Select Case what
                                          Case "api_id" : Return apiId

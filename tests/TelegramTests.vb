@@ -10,11 +10,14 @@ Public Class TelegramTests
     End Sub
 
     <Fact>
-    Public Sub WrongCodeLeavesNoChatList()
+    Public Sub WrongCodeLeavesNoChatListAndARetrySignsIn()
         Ui.Reset()
         Dim form = Ui.SignIn(Ui.Open(), "99999")
         Assert.Contains("로그인 실패: PHONE_CODE_INVALID", Ui.Shown)
         Assert.Empty(form.ComboBox3.Items)
+        Ui.SignIn(form)
+        Assert.Contains("로그인 성공!", Ui.Shown)
+        Assert.Equal(3, form.ComboBox3.Items.Count)
     End Sub
 
     <Fact>

@@ -18,10 +18,15 @@ Namespace WTelegram
         Private _accountPath As String
         Private _account As JObject
         Private _signedIn As Boolean
+        Private ReadOnly _session As FileStream
 
-        ''' <summary>config answers each setting the client asks for: api_id, phone_number, …</summary>
+        ''' <summary>
+        ''' config answers each setting the client asks for: api_id, phone_number, … The session
+        ''' file stays open, readable by others only, until Dispose.
+        ''' </summary>
         Public Sub New(config As Func(Of String, String), sessionStore As Stream)
             _config = config
+            _session = New FileStream(config("session_pathname"), FileMode.OpenOrCreate, FileAccess.ReadWrite, FileShare.Read)
         End Sub
 
         ''' <summary>
@@ -34,7 +39,8 @@ Namespace WTelegram
             _accountPath = Path.Combine(Path.GetDirectoryName(sessionPath), "telegram-account.json")
             _account = JObject.Parse(File.ReadAllText(_accountPath))
             Dim phone = CStr(_account("phone_number"))
-            If Not File.Exists(sessionPath) OrElse File.ReadAllText(sessionPath) <> phone Then
+            _session.Position = 0
+            If New StreamReader(_session, Text.Encoding.UTF8, False, 1024, True).ReadToEnd() <> phone Then
                 If _config("api_id") <> CStr(_account("api_id")) OrElse _config("api_hash") <> CStr(_account("api_hash")) Then
                     Throw New RpcException("API_ID_INVALID")
                 End If
@@ -46,7 +52,10 @@ Namespace WTelegram
                 If Not String.IsNullOrEmpty(password) AndAlso _config("password") <> password Then
                     Throw New RpcException("PASSWORD_HASH_INVALID")
                 End If
-                File.WriteAllText(sessionPath, phone)
+                Dim saved = Text.Encoding.UTF8.GetBytes(phone)
+                _session.SetLength(0)
+                _session.Write(saved, 0, saved.Length)
+                _session.Flush()
             End If
             _signedIn = True
             Return Task.CompletedTask
@@ -122,6 +131,7 @@ Namespace WTelegram
 
         Public Sub Dispose() Implements IDisposable.Dispose
             _signedIn = False
+            _session.Dispose()
         End Sub
 
         Private Sub RequireSignIn()
