@@ -35,8 +35,7 @@ Namespace WTelegram
         ''' session file.
         ''' </summary>
         Public Function LoginUserIfNeeded(codeSettings As Object, reloginOnFailedResume As Boolean) As Task
-            Dim sessionPath = _config("session_pathname")
-            _accountPath = Path.Combine(Path.GetDirectoryName(sessionPath), "telegram-account.json")
+            _accountPath = Path.Combine(Path.GetDirectoryName(_session.Name), "telegram-account.json")
             _account = JObject.Parse(File.ReadAllText(_accountPath))
             Dim phone = CStr(_account("phone_number"))
             _session.Position = 0
