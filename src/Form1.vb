@@ -805,7 +805,7 @@ Public Class Form1
                 If bm Is Nothing Then Continue For
 
                 Dim txt = If(bm.message, "").Trim()
-                Dim m As Integer = CInt(CallByName(bm, "id", CallType.Get))
+                Dim msgId As Integer = CInt(CallByName(bm, "id", CallType.Get))
 
                 ' Text-only messages with empty text are skipped. Media messages are always
                 ' listed, captioned with their first 40 characters or "미디어".
@@ -815,7 +815,7 @@ Public Class Form1
                         ComboBox2.Items.Add(New SavedItem With {
                             .Kind = SavedKind.Text,
                             .Display = $"[텍스트] {Trunc(txt, 40)}",
-                            .MsgId = m
+                            .MsgId = msgId
                         })
                     End If
                 Else
@@ -824,7 +824,7 @@ Public Class Form1
                     ComboBox2.Items.Add(New SavedItem With {
                         .Kind = SavedKind.Media,
                         .Display = $"[미디어] {caption}",
-                        .MsgId = m
+                        .MsgId = msgId
                     })
                 End If
             Next
@@ -1000,11 +1000,11 @@ Public Class Form1
     ' 메시지에서 마지막 밑줄 뒤의 숫자를 초로 파싱하는 유틸
     Private Function ParseFloodWaitSeconds(message As String) As Integer
         ' 1) 마지막 밑줄 위치
-        Dim parts = message.LastIndexOf("_"c)
+        Dim underscoreIndex = message.LastIndexOf("_"c)
         ' Takes the digits after the last underscore. "FLOOD_WAIT_35" gives 35, while a trailing
         ' underscore, no underscore at all, or a non-integer tail gives 60.
-        If parts >= 0 AndAlso parts + 1 < message.Length Then
-            Dim tail = message.Substring(parts + 1)
+        If underscoreIndex >= 0 AndAlso underscoreIndex + 1 < message.Length Then
+            Dim tail = message.Substring(underscoreIndex + 1)
             Dim sec As Integer
             If Integer.TryParse(tail, sec) Then
                 Return sec
@@ -1103,7 +1103,7 @@ Public Class Form1
     ''' Selecting the last line scrolls it into view, and DoEvents lets the window repaint between
     ''' steps.
     ''' </summary>
-    Public Sub LOG(ByVal T As String)
+    Public Sub LOG(ByVal message As String)
         Try
             Application.DoEvents()
             While LOG_LIST.Items.Count > 2000
@@ -1111,7 +1111,7 @@ Public Class Form1
                 Application.DoEvents()
             End While
 
-            LOG_LIST.Items.Add("[" & Date.Now & "] " & T)
+            LOG_LIST.Items.Add("[" & Date.Now & "] " & message)
             LOG_LIST.SelectedIndex = LOG_LIST.Items.Count - 1
             Application.DoEvents()
         Catch ex As Exception
